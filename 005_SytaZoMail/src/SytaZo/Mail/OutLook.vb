@@ -12,8 +12,8 @@ Namespace SytaZo.Mail
 ''' Values given to the properties are only stored; Create copies them onto the mail item.
 ''' </summary>
 Friend Class OutLook
-    Private _App As Outlook.Application
-    Private _Item As Outlook._MailItem
+    Private _App As Global.Microsoft.Office.Interop.Outlook.Application
+    Private _Item As Global.Microsoft.Office.Interop.Outlook._MailItem
 
     Public Action As Global.SytaZo.File.Question.QuestionFileProperties.Action
 
@@ -26,7 +26,7 @@ Friend Class OutLook
 
 
     Sub New()
-        Me._App = New Outlook.Application
+        Me._App = New Global.Microsoft.Office.Interop.Outlook.Application
         Me._Item = Me._App.CreateItem(OlItemType.olMailItem)
         ' With no other setting, Create displays the message.
         Me.Action = Global.SytaZo.File.Question.QuestionFileProperties.Action.Show
