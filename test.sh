@@ -3,4 +3,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# The desktop's "open with" stand-in and the folder it records opened files in.
+export PATH="$PWD/stubs/desktop:$PATH"
+export SYTAZO_OPENED="${SYTAZO_OPENED:-${TMPDIR:-/tmp}/SytaZo.opened}"
 xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test SytaZo.slnx "$@"
