@@ -1,8 +1,9 @@
 // Stand-in for the Janus GridEX grid control (Janus.Windows.GridEx.v3.dll), which no registry serves.
 // A plain DataGridView shows the rows of the bound table, in card view as in table view, with a record
 // navigator below it that also holds the add and delete buttons where those are allowed (Mono's
-// DataGridView loses track of bound rows when it shows a new row of its own). The columns come from the layout string where it names any (see Structure.cs),
-// else from the bound table. Settings that only style the real grid are kept and not acted on.
+// DataGridView loses track of bound rows when it shows a new row of its own). The columns come from
+// the layout string where it names any (see Structure.cs), else from the bound table. Settings that
+// only style the real grid are kept and not acted on.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
