@@ -7,6 +7,7 @@ using System.Windows.Forms;
 
 using SytaZo.SystemFramework;
 using SytaZo.SystemFramework.Helper;
+using License = SytaZo.SystemFramework.Helper.License;
 using Janus.Windows.Ribbon;
 using Aspose.Words;
 
