@@ -93,7 +93,7 @@ namespace SytaZo.Tests
 
                     grid.CurrentCell = grid.Rows[1].Cells["Version"];
                     Opened.During(() => Command(versions, "Open as PDF").PerformClick(),
-                        pdf => Assert.Contains("Second text", Opened.Text(pdf)));
+                        pdf => Assert.Contains("Second text", Opened.Text(System.IO.File.ReadAllBytes(pdf))));
                     Opened.During(() => Command(versions, "Open as Doc").PerformClick(), dot =>
                     {
                         Assert.EndsWith(".dot", dot);
@@ -250,11 +250,15 @@ namespace SytaZo.Tests
         }
 
         /// <summary>A PDF's text, as pdftotext reads it.</summary>
-        public static string Text(string pdf)
+        public static string Text(byte[] pdf)
         {
-            var info = new ProcessStartInfo("pdftotext", "\"" + pdf + "\" -") { UseShellExecute = false, RedirectStandardOutput = true };
+            var info = new ProcessStartInfo("pdftotext", "- -") { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
             using (Process process = Process.Start(info))
+            {
+                process.StandardInput.BaseStream.Write(pdf, 0, pdf.Length);
+                process.StandardInput.Close();
                 return process.StandardOutput.ReadToEnd();
+            }
         }
     }
 }
