@@ -234,7 +234,7 @@ Public Class Complier
                 .Add(Application.StartupPath & "\Janus.Windows.Common.v3.dll")
                 .Add(Application.StartupPath & "\Janus.Data.v3.dll")
                 .Add(Application.StartupPath & "\Janus.Windows.GridEx.v3.dll")
-                .Add(Application.StartupPath & "\SytaZo.Systemwork.dll")
+                .Add(Application.StartupPath & "\SytaZo.SystemFramework.dll")
                 .Add(Application.StartupPath & "\SytaZo.Controls.dll")
 
             End With
@@ -412,7 +412,7 @@ Public Class Complier
                 .Add(Application.StartupPath & "\Janus.Windows.Common.v3.dll")
                 .Add(Application.StartupPath & "\Janus.Data.v3.dll")
                 .Add(Application.StartupPath & "\Janus.Windows.GridEx.v3.dll")
-                .Add(Application.StartupPath & "\SytaZo.Systemwork.dll")
+                .Add(Application.StartupPath & "\SytaZo.SystemFramework.dll")
                 .Add(Application.StartupPath & "\SytaZo.Controls.dll")
 
             End With
