@@ -20,12 +20,12 @@ Public Class CompilerTests
         Environment.SetEnvironmentVariable("PATH", stubs & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         For Each name As String In Shipped
             Dim target As String = Path.Combine(Application.StartupPath, name & ".dll")
-            If Not File.Exists(target) Then File.Copy(Path.Combine(bin, name & ".dll"), target) : placed.Add(target)
+            If Not IO.File.Exists(target) Then IO.File.Copy(Path.Combine(bin, name & ".dll"), target) : placed.Add(target)
         Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        placed.ForEach(AddressOf File.Delete)
+        placed.ForEach(AddressOf IO.File.Delete)
         If Not hadTemp AndAlso Directory.Exists(temp) Then Directory.Delete(temp, True)
     End Sub
 
