@@ -71,6 +71,7 @@ Public Class CompilerTests
         Dim loaded As New Complier()
         loaded.LoadAssembly(file)
         Assert.Equal(5, loaded.GetProperty("Total"))
+        IO.File.Delete(file)
     End Sub
 
     <Fact>
