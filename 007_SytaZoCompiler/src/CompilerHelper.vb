@@ -1,7 +1,7 @@
 Imports System
 Imports System.Windows.Forms
 
-Module CompilerHelper
+Public Module CompilerHelper
 
     Public Function Compile(ByRef Compiler As Complier, ByVal Script As String) As Boolean
         Try
