@@ -1,11 +1,14 @@
 using System;
+using System.IO;
 using System.Windows.Forms;
+using SytaZo.File.Answer.UserControls;
 using SytaZo.SystemFramework.Helper.License;
 
 namespace SytaZo.Example
 {
     /// <summary>
-    /// A host program as it uses these libraries: the trial check first, then the licence dialog.
+    /// A host program as it uses these libraries: the trial check first, then the licence dialog,
+    /// then a window with the answer file named on the command line.
     /// </summary>
     static class Program
     {
@@ -24,6 +27,16 @@ namespace SytaZo.Example
             }
 
             new LicenseInfo().ShowDialog();
+
+            var answerFile = new AnswerFile { Dock = DockStyle.Fill };
+            var window = new Form { Text = "Answer file", ClientSize = answerFile.Size };
+            window.Controls.Add(answerFile);
+            if (args.Length > 0)
+            {
+                answerFile.Title = Path.GetFileName(args[0]);
+                answerFile.FileName = args[0];
+            }
+            Application.Run(window);
         }
     }
 }

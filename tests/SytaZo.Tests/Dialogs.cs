@@ -9,11 +9,12 @@ namespace SytaZo.Tests
 {
     /// <summary>
     /// Answers the modal dialogs a call opens, as a user would: each one that shows while the call
-    /// runs is closed with the given result, and its caption is recorded.
+    /// runs is closed with the given result, and its caption is recorded. fill, where given, first
+    /// fills in each one, as a user types into it.
     /// </summary>
     static class Dialogs
     {
-        public static List<string> Answer(Action action, DialogResult result = DialogResult.Cancel)
+        public static List<string> Answer(Action action, DialogResult result = DialogResult.Cancel, Action<Form> fill = null)
         {
             var seen = new List<string>();
             var timer = new Timer { Interval = 100 };
@@ -22,6 +23,7 @@ namespace SytaZo.Tests
                 foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).ToList())
                 {
                     seen.Add(f.Text);
+                    if (fill != null) fill(f);
                     f.DialogResult = result;
                 }
             };
