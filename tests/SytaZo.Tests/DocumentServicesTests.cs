@@ -138,14 +138,11 @@ namespace SytaZo.Tests
             web.Add("USers", id + "3", id, "Cy", "cy@example.org", true);
             using (var reviewers = new UserReviewers())
             {
-                reviewers.Shown += (s, e) =>
-                {
-                    DataGridView grid = ControlTree.Find<DataGridView>(reviewers);
-                    Assert.Equal(new[] { "Ann", "Cy" }, grid.Rows.Cast<DataGridViewRow>().Select(r => r.Cells["Name"].Value));
-                    grid.CurrentCell = grid.Rows[1].Cells["Name"];
-                    reviewers.DialogResult = DialogResult.OK;
-                };
-                Assert.Equal(DialogResult.OK, reviewers.ShowDialog(id));
+                DialogResult result = DialogResult.None;
+                DataGridView grid = ControlTree.Find<DataGridView>(reviewers);
+                Dialogs.Answer(() => result = reviewers.ShowDialog(id), DialogResult.OK, f => grid.CurrentCell = grid.Rows[1].Cells["Name"]);
+                Assert.Equal(DialogResult.OK, result);
+                Assert.Equal(new[] { "Ann", "Cy" }, grid.Rows.Cast<DataGridViewRow>().Select(r => r.Cells["Name"].Value));
                 Assert.Equal(new[] { "cy@example.org", id + "3", "Cy" }, new[] { reviewers.ReviewerEmail, reviewers.ReviewerID, reviewers.ReviewerName });
             }
         }
@@ -216,9 +213,12 @@ namespace SytaZo.Tests
         public static void Clean(string prefix)
         {
             string folder = File("");
-            if (Directory.Exists(folder))
-                foreach (string file in Directory.GetFiles(folder, prefix + "*"))
-                    System.IO.File.Delete(file);
+            if (!Directory.Exists(folder))
+                return;
+            foreach (string file in Directory.GetFiles(folder, prefix + "*"))
+                System.IO.File.Delete(file);
+            if (Directory.GetFileSystemEntries(folder).Length == 0)
+                Directory.Delete(folder);
         }
     }
 
@@ -239,7 +239,9 @@ namespace SytaZo.Tests
                 string log = Path.Combine(folder, "opened.log");
                 for (int i = 0; i < 200 && !System.IO.File.Exists(log); i++)
                     Thread.Sleep(50);
-                check(Path.Combine(folder, "1-" + Path.GetFileName(System.IO.File.ReadAllText(log).Split('\t', '\n')[1])));
+                string path = System.IO.File.ReadAllText(log).Split('\t', '\n')[1];
+                check(Path.Combine(folder, "1-" + Path.GetFileName(path)));
+                System.IO.File.Delete(path);
             }
             finally
             {
