@@ -220,7 +220,7 @@ namespace SytaZo.File
 			//Initialize byte array with a null value initially.
 			byte[] data = null;
 
-			if (!System.IO.File.Exists(sPath))
+			if (!File.Exists(sPath))
 			{
 				return data;
 			}
