@@ -78,6 +78,7 @@ namespace SytaZo.Clauses.UserControls
       public void LoadNew()
       {
           Clear();
+          m_fName = "";
           // Starts the library with one empty row.
           Datasets.ClauseLibrary.ClauseRow row = this.dsClause._Clause.NewClauseRow();
           this.dsClause._Clause.AddClauseRow(row);

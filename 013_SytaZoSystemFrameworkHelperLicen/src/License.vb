@@ -93,9 +93,10 @@ Public NotInheritable Class License
 
     ''' <summary>
     ''' Takes an unlock code: Base64 licence data encrypted with DecryptionKey. Any other code is
-    ''' reported and leaves the licence as it was.
+    ''' reported and leaves the licence as it was saved, which is read first.
     ''' </summary>
     Public Shared Sub LoadLicense(ByVal code As String)
+        LoadLicense()
         Try
             Apply(Decrypt.DecryptBase64(code.Trim(), DecryptionKey))
             isTrial = (Level = Levels.Trial)

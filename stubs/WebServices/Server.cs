@@ -102,7 +102,11 @@ namespace WebServices
 						if (result is byte[] bytes)
 							writer.WriteBase64(bytes, 0, bytes.Length);
 						else if (result is DataSet data)
+						{
+							// A server sends the rows it has read as unchanged rows.
+							data.AcceptChanges();
 							((IXmlSerializable)data).WriteXml(writer);
+						}
 						else
 							writer.WriteString(Convert.ToString(result, CultureInfo.InvariantCulture));
 						writer.WriteEndElement();

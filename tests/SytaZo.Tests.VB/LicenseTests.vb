@@ -100,15 +100,21 @@ Public Class LicenseTests
     End Sub
 
     <Fact>
-    Public Sub AnInventedCodeLeavesTheTrial()
-        License.Level = License.Levels.Trial
+    Public Sub AnInventedCodeLeavesTheSavedTrial()
+        CheckTrial(30, -1)
+        ' What a new program run holds before any LoadLicense.
+        License.Level = License.Levels.Trial : License.ExpiryDate = Nothing : License.LastRunDate = Nothing
+        License.OldDay = "" : License.OldMonth = "" : License.OldYear = ""
         Dim unlock As New Unlock()
         Dim seen As List(Of String) = Dialogs.Answer(Sub() unlock.AuthSerial("SYTZ-1234-ABCD-9876"))
 
         Assert.Equal(1, seen.Count)
         Assert.Equal(License.Levels.Trial, License.Level)
-        License.LoadLicense()
+        Dim status As New UnlockStatus()
+        status.LoadLicense()
         Assert.Equal(License.Levels.Trial, License.Level)
+        Assert.Equal("30", status.UsedTrialDays)
+        Assert.Equal(15, License.TrialDaysRemaing)
     End Sub
 
 End Class

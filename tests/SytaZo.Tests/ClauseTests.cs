@@ -16,15 +16,26 @@ namespace SytaZo.Tests
             + "</ClauseLibrary>";
 
         [Fact]
-        public void LoadNewGivesOneEmptyClause()
+        public void LoadNewGivesOneEmptyClauseThatIsSavedThroughTheDialog()
         {
-            var clause = new Clause();
-            clause.Data = Library;
+            string file = Path.GetTempFileName();
+            try
+            {
+                System.IO.File.WriteAllText(file, Library);
+                var clause = new Clause();
+                clause.LoadFile(file);
 
-            clause.LoadNew();
+                clause.LoadNew();
 
-            DataRow row = Assert.Single(clause.dsClause._Clause.Rows.Cast<DataRow>());
-            Assert.True(new[] { "Name", "Description", "FileName" }.All(row.IsNull));
+                DataRow row = Assert.Single(clause.dsClause._Clause.Rows.Cast<DataRow>());
+                Assert.True(new[] { "Name", "Description", "FileName" }.All(row.IsNull));
+                Assert.Equal(new[] { "Save As" }, Dialogs.Answer(() => clause.SaveData()));
+                Assert.Equal(Library, System.IO.File.ReadAllText(file));
+            }
+            finally
+            {
+                System.IO.File.Delete(file);
+            }
         }
 
         [Fact]

@@ -86,7 +86,7 @@ namespace SytaZo.Tests
         }
 
         [Fact]
-        public void DeleteRemovesTheUserOnTheServer()
+        public void DeleteRemovesTheUserOnTheServerAndNewThenGivesOneRow()
         {
             user.LoadData("u1");
             user.Delete();
@@ -94,6 +94,9 @@ namespace SytaZo.Tests
             Assert.Null(Stored("u1"));
             Assert.Empty(server.Data.Tables["UserGroups"].Rows);
             Assert.NotNull(Stored("u2"));
+
+            user.New();
+            Assert.Equal(new object[] { user.UserID }, LibraryTests.Column(user, "ID"));
         }
 
         Janus.Windows.GridEX.GridEX Grid(string name)
