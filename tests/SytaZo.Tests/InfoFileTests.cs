@@ -73,6 +73,14 @@ namespace SytaZo.Tests
                 doc.LoadXml(meta.Data);
                 Assert.Equal("Rent", doc.SelectSingleNode("/Meta/MetaData/Title").InnerText);
                 Assert.Equal("Ann", doc.SelectSingleNode("/Meta/MetaData/Author").InnerText);
+
+                // Data set again, e.g. for another file, holds that file's meta data alone.
+                meta.Data = "<Meta><MetaData><Title>Loan</Title><Pages>3</Pages></MetaData></Meta>";
+                doc.LoadXml(meta.Data);
+                Assert.Equal("Loan", doc.SelectSingleNode("/Meta/MetaData/Title").InnerText);
+                Assert.Equal("3", doc.SelectSingleNode("/Meta/MetaData/Pages").InnerText);
+                Assert.Single(doc.SelectNodes("/Meta/MetaData"));
+                Assert.Equal(new[] { "Loan" }, grid.Rows.Cast<DataGridViewRow>().Select(r => r.Cells["Title"].Value));
             }
         }
     }

@@ -463,11 +463,12 @@ namespace SytaZo.File.Info.UserControls
                         tlb.Columns["ParentID"].Visible = false;
                         tlb.Columns["ParentID"].PrintMode = Janus.Windows.GridEX.ColumnPrintMode.AllPages;
                     }
-                    if (tlb.Columns.Contains("File_Id"))
-                    {
-                        tlb.Columns["File_Id"].Visible = false;
-                        tlb.Columns["File_Id"].PrintMode = Janus.Windows.GridEX.ColumnPrintMode.AllPages;
-                    }
+                    foreach (Janus.Windows.GridEX.GridEXColumn col in tlb.Columns)
+                        if (col.Key.EndsWith("_Id"))
+                        {
+                            col.Visible = false;
+                            col.PrintMode = Janus.Windows.GridEX.ColumnPrintMode.AllPages;
+                        }
                 }
                 // The root node is level 0 and stands for "File", so only the sub-table nodes get
                 // a record navigator.

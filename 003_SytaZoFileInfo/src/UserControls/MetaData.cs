@@ -23,7 +23,7 @@ namespace SytaZo.File.Info.UserControls
 		}
 
         /// <summary>
-        /// Parses the XML into the shared DataSet and binds the card view to its "MetaData" table,
+        /// Parses the XML into a new DataSet and binds the card view to its "MetaData" table,
         /// so the input needs elements that form a table of that name.
         /// </summary>
         public void Load(string metadata)
@@ -40,8 +40,8 @@ namespace SytaZo.File.Info.UserControls
             readerSettings.XmlResolver = null;
             // DTDs are parsed, but with a null resolver no external entity or DTD is fetched.
             readerSettings.DtdProcessing = DtdProcessing.Parse;
-            // ReadXml adds to whatever the DataSet already holds, because nothing clears it
-            // between loads.
+            // Each load reads into a new DataSet, so nothing of an earlier load stays.
+            dsMetaData = new System.Data.DataSet();
             dsMetaData.ReadXml(XmlReader.Create(xmlSR, readerSettings));
 
             grdMetaData.DataMember = "MetaData";
