@@ -59,6 +59,13 @@ namespace SytaZo.Tests
             Assert.Equal(new[] { "Save" }, Dialogs.Answer(() => user.UserID = "u2", DialogResult.Cancel));
             Assert.Equal("u1", user.UserID);
             Assert.Equal("Ann", Stored("u1")["Name"]);
+            // Cancel keeps the edited user on show, whether another is loaded or a new one made.
+            Assert.Equal(new[] { "Save" }, Dialogs.Answer(() => user.LoadData("u2"), DialogResult.Cancel));
+            Assert.Equal(new[] { "Anne" }, LibraryTests.Column(user, "Name"));
+            Assert.Equal(new[] { "Save" }, Dialogs.Answer(() => user.New(), DialogResult.Cancel));
+            Assert.Equal(new object[] { "u1" }, LibraryTests.Column(user, "ID"));
+            Assert.Equal(new[] { "Anne" }, LibraryTests.Column(user, "Name"));
+            Assert.Equal("u1", user.UserID);
 
             Assert.Equal(new[] { "Save" }, Dialogs.Answer(() => user.UserID = "u2", DialogResult.Yes));
             Assert.Equal("u2", user.UserID);

@@ -28,12 +28,15 @@ namespace SytaZo.User.UserControls
 				if (_isdirty)
 				{
 					// Cancel leaves the previous ID in place and keeps the unsaved edits; Yes
-					// saves before the switch, so the save still goes out under the old ID.
+					// saves before the switch, so the save still goes out under the old ID; No
+					// drops them.
 					DialogResult result = MessageBox.Show("User information has been changed, do you want to save?","Save",MessageBoxButtons.YesNoCancel,MessageBoxIcon.Question);
 					if (result == DialogResult.Cancel)
 						return;
 					else if (result == DialogResult.Yes)
 						SaveData();
+					else
+						_isdirty = false;
 				}
 				_userid = value;
 			}
@@ -45,6 +48,8 @@ namespace SytaZo.User.UserControls
 		public void LoadData(string userid)
 		{
 			this.UserID = userid;
+			if (_isdirty)
+				return;
 			// Each call creates a new service proxy, as do New, Delete and SaveData.
 			SytaZo.User.User u = new SytaZo.User.User();
 			_dsUser = u.UserGet(userid);
@@ -62,9 +67,11 @@ namespace SytaZo.User.UserControls
 
 		public void New()
 		{
-			// Setting UserID runs the unsaved-changes prompt first, and if it is cancelled the new
-			// row still gets the old ID.
+			// Setting UserID runs the unsaved-changes prompt first, and if it is cancelled no row
+			// is added.
 			this.UserID = System.Guid.NewGuid().ToString();
+			if (_isdirty)
+				return;
 			DataRow row = _dsUser.Tables[0].NewRow();
 			row["ID"] = this.UserID;
 			_dsUser.Tables[0].Rows.Add(row);
