@@ -240,6 +240,7 @@ namespace SytaZo.File
 			//In this case we want to read entire file. 
 			//So supplying total number of bytes.
 			data = br.ReadBytes((int)numBytes);
+			br.Close();
 
 
 			return data;

@@ -57,9 +57,8 @@ namespace SytaZo.DocumentServices
 			// The server sends compressed bytes; decompress before decoding, since the cache
 			// stores the plain XML text and ReadXml needs it uncompressed.
 			dataString = SytaZo.Encryption.Compression.Decompress(dataString);
-			// ASCII decoding turns every byte above 127 into '?', so the form XML is expected to
-			// be plain ASCII.
-			System.Text.ASCIIEncoding encoding = new System.Text.ASCIIEncoding();
+			// The form XML is decoded as UTF-8, which keeps accented and other non-ASCII text.
+			System.Text.UTF8Encoding encoding = new System.Text.UTF8Encoding();
 			string sData = encoding.GetString(dataString);
 			CacheSaveForm(sData, id);
 			TextReader tr = new StringReader(sData);

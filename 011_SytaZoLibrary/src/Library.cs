@@ -32,9 +32,8 @@ namespace SytaZo.Library
             // The response arrives compressed and is decompressed before decoding.
             tmp = SytaZo.Encryption.Compression.Decompress(tmp);
 
-            // ASCII decoding replaces any byte above 127 with '?', so non-ASCII content is not
-            // preserved.
-            System.Text.ASCIIEncoding encoding = new System.Text.ASCIIEncoding();
+            // The content is decoded as UTF-8, which keeps accented and other non-ASCII text.
+            System.Text.UTF8Encoding encoding = new System.Text.UTF8Encoding();
             ret = encoding.GetString(tmp);
 
             return ret;

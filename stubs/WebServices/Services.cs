@@ -5,7 +5,6 @@ using System.Data;
 using System.IO;
 using System.IO.Compression;
 using System.Linq;
-using System.Text;
 using System.Xml;
 using SytaZo.Encryption;
 
@@ -38,9 +37,9 @@ namespace WebServices
 				switch (service + "." + method)
 				{
 					case "library.FileGet":
-						return Zip(Encoding.ASCII.GetBytes(File.ReadAllText(Document(ds, id("id"), XmlConvert.ToBoolean(arg("currVersion")), ".xml"))));
+						return Stored(Document(ds, id("id"), XmlConvert.ToBoolean(arg("currVersion")), ".xml"));
 					case "library.FileDocumentGet":
-						return Zip(File.ReadAllBytes(Document(ds, id("id"), XmlConvert.ToBoolean(arg("currVersion")), ".doc")));
+						return Stored(Document(ds, id("id"), XmlConvert.ToBoolean(arg("currVersion")), ".doc"));
 					case "library.FileGetCurrVersionNumber":
 					{
 						object max = ds.Tables["FileVersions"].Compute("MAX(Version)", "FileID=" + Q(id("id")));
@@ -100,7 +99,7 @@ namespace WebServices
 						break;
 					}
 					case "user.FileGet":
-						return Zip(File.ReadAllBytes(Document(ds, id("id"), false, ".doc")));
+						return Stored(Document(ds, id("id"), false, ".doc"));
 					case "user.FileGetPDF":
 					{
 						var document = new Aspose.Words.Document(Document(ds, id("id"), false, ".doc"));
@@ -232,6 +231,14 @@ namespace WebServices
 		private static string Plain(string encrypted)
 		{
 			return Decrypt.DecryptBase64(encrypted, Keys.KeySytaZoWebServices);
+		}
+
+		/// <summary>
+		/// A file of the data folder as it is stored, compressed; null when the version has none.
+		/// </summary>
+		private static byte[] Stored(string path)
+		{
+			return File.Exists(path) ? Zip(File.ReadAllBytes(path)) : null;
 		}
 
 		private static byte[] Zip(byte[] data)

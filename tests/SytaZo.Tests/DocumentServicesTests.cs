@@ -38,12 +38,12 @@ namespace SytaZo.Tests
         public void FormGetServesTheCachedFormWhileItsVersionIsCurrentAndCurrVersionIsTrue()
         {
             string file = id + "f";
-            web.AddForm(file, id + "v1", 1, "<Form><Info><Version>1</Version><Name>One</Name></Info></Form>");
-            Assert.Equal("One", Cache.FormGet(file).Tables[0].Rows[0]["Name"]);
-            Assert.DoesNotContain("One", System.IO.File.ReadAllText(CacheFolder.File(file + ".xml")));
+            web.AddForm(file, id + "v1", 1, "<Form><Info><Version>1</Version><Name>Oné</Name></Info></Form>");
+            Assert.Equal("Oné", Cache.FormGet(file).Tables[0].Rows[0]["Name"]);
+            Assert.DoesNotContain("Oné", System.IO.File.ReadAllText(CacheFolder.File(file + ".xml")));
 
             System.IO.File.WriteAllText(Path.Combine(web.Folder, id + "v1.xml"), "<Form><Info><Version>1</Version><Name>Changed</Name></Info></Form>");
-            Assert.Equal("One", Cache.FormGet(file).Tables[0].Rows[0]["Name"]);
+            Assert.Equal("Oné", Cache.FormGet(file).Tables[0].Rows[0]["Name"]);
             Cache.CurrVersion = false;
             try
             {
@@ -100,9 +100,12 @@ namespace SytaZo.Tests
                         Assert.Equal(Bytes(@"{\rtf1 Second text}"), System.IO.File.ReadAllBytes(dot));
                     });
 
-                    web.AddUserDocument(file, id + "v3", 3, "Review", Bytes(@"{\rtf1 Third text}"));
+                    // A version without a document opens nothing.
+                    web.AddUserDocument(file, id + "v3", 3, "Review", null);
                     Command(versions, "Refresh").PerformClick();
                     Assert.Equal(3, grid.Rows.Count);
+                    grid.CurrentCell = grid.Rows[2].Cells["Version"];
+                    Command(versions, "Open as PDF").PerformClick();
                 }
             }
             finally
@@ -193,6 +196,7 @@ namespace SytaZo.Tests
                 var versions = new ucVersions { FileType = ucVersions.FileTypes.Form };
                 form.Controls.Add(versions);
                 form.Show();
+                Assert.Equal("", versions.SelectedFileID);
 
                 versions.ID = id + "f";
                 DataGridView grid = ControlTree.Find<DataGridView>(versions);

@@ -31,11 +31,11 @@ namespace SytaZo.Tests
         public void WrapperCallsReachTheServiceWithEncryptedIdentifiersAndGetTheStoredData()
         {
             server.AddForm("f1", "v1", 1, folderId: "d7");
-            server.AddForm("f1", "v2", 2, document: new byte[] { 1, 2, 3 });
+            server.AddForm("f1", "v2", 2, "<Form><Info><Version>2</Version><Name>Café</Name></Info></Form>", new byte[] { 1, 2, 3 });
             License.LibraryID = "lib1";
             var library = new SytaZo.Library.Library();
 
-            Assert.Equal("<Form><Info><Version>2</Version></Info></Form>", library.FileGet("f1", true));
+            Assert.Equal("<Form><Info><Version>2</Version><Name>Café</Name></Info></Form>", library.FileGet("f1", true));
             Assert.Equal("<Form><Info><Version>1</Version></Info></Form>", library.FileGet("v1", false));
             Assert.Equal(new byte[] { 1, 2, 3 }, SytaZo.Encryption.Compression.Decompress(library.FileDocumentGet("f1")));
             Assert.Equal(2, library.FileGetCurrVersionNumber("f1"));

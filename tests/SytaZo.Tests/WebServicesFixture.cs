@@ -52,13 +52,15 @@ namespace SytaZo.Tests
         }
 
         /// <summary>
-        /// A version of a user document with its status, "Review", "Reviewed" or "Final". Any
-        /// document LibreOffice reads will do, e.g. the bytes of "{\rtf1 Some text}".
+        /// A version of a user document with its status, "Review", "Reviewed" or "Final", and its
+        /// document unless that is null. Any document LibreOffice reads will do, e.g. the bytes of
+        /// "{\rtf1 Some text}".
         /// </summary>
         public void AddUserDocument(string fileId, string versionId, int version, string status, byte[] document, string folderId = "")
         {
             AddVersion(fileId, versionId, version, status, folderId);
-            System.IO.File.WriteAllBytes(Path.Combine(Folder, versionId + ".doc"), document);
+            if (document != null)
+                System.IO.File.WriteAllBytes(Path.Combine(Folder, versionId + ".doc"), document);
         }
 
         private void AddVersion(string fileId, string versionId, int version, string status, string folderId)

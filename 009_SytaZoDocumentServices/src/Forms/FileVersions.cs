@@ -112,6 +112,8 @@ namespace SytaZo.DocumentServices.Forms
                 fsDoc.Close();
                 
             }
+            else
+                return;
 
             ProcessStartInfo ps = new ProcessStartInfo();
 

@@ -150,13 +150,13 @@ namespace SytaZo.DocumentServices.UserControls
         }
 
         /// <summary>
-        /// Reads the ID column of the grid's current row.
+        /// Reads the ID column of the grid's current row; "" when there is none.
         /// </summary>
         public string SelectedFileID
         {
             get
             {
-                return this.grdMain.GetValue("ID").ToString();
+                return Convert.ToString(this.grdMain.GetValue("ID"));
             }
         }
 
