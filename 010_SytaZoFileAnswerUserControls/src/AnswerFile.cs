@@ -138,7 +138,7 @@ namespace SytaZo.File.Answer.UserControls
                 {
                     Info.AcceptChanges();
                     string data = Info.GetXml();
-                    data = data.Replace("</File>", "");
+                    data = data.Remove(data.LastIndexOf("</File>"));
                     data += "</File>";
                     var sw = new System.IO.StreamWriter(FileName);
                     sw.Write(data);
@@ -196,7 +196,7 @@ namespace SytaZo.File.Answer.UserControls
                 string strSQL = "";
 
                 {
-                    ID = System.Guid.NewGuid().ToString();
+                    m_ID = System.Guid.NewGuid().ToString();
                     strSQL = "Insert Into Info (ID, Info) Values ('" + ID + "', @Data)";
                     var param = new OleDbParameter("@Data", Info.GetXml());
                     cmdSave.Parameters.Add(param);
@@ -223,7 +223,7 @@ namespace SytaZo.File.Answer.UserControls
                 {
                     if ((ID == "" || ID == null))
                     {
-                        ID = System.Guid.NewGuid().ToString();
+                        m_ID = System.Guid.NewGuid().ToString();
                         strSQL = "Insert Into Info (ID, Info) Values ('" + ID + "', @Data)";
                         var param = new OleDbParameter("@Data", Info.GetXml());
                         cmdSave.Parameters.Add(param);
@@ -348,18 +348,22 @@ namespace SytaZo.File.Answer.UserControls
                         table.Columns["ParentID"].Visible = false;
                         table.Columns["ParentID"].PrintMode = Janus.Windows.GridEX.ColumnPrintMode.Never;
                     }
-                    if (table.Columns.Contains("File_Id"))
-                    {
-                        table.Columns["File_Id"].Visible = false;
-                        table.Columns["File_Id"].PrintMode = Janus.Windows.GridEX.ColumnPrintMode.Never;
-                    }
+                    foreach (Janus.Windows.GridEX.GridEXColumn column in table.Columns)
+                        if (column.Key.EndsWith("_Id"))
+                        {
+                            column.Visible = false;
+                            column.PrintMode = Janus.Windows.GridEX.ColumnPrintMode.Never;
+                        }
                 }
                 if (tvAnswerFile.SelectedNode != null)
                     if (tvAnswerFile.SelectedNode.Level > 0)
                     {
                         this.grdAnswerFile.View = Janus.Windows.GridEX.View.TableView;
-                        this.grdAnswerFile.AllowAddNew = Janus.Windows.GridEX.InheritableBoolean.True;
-                        this.grdAnswerFile.AllowDelete = Janus.Windows.GridEX.InheritableBoolean.True;
+                        if (this.grdAnswerFile.AllowEdit != Janus.Windows.GridEX.InheritableBoolean.False)
+                        {
+                            this.grdAnswerFile.AllowAddNew = Janus.Windows.GridEX.InheritableBoolean.True;
+                            this.grdAnswerFile.AllowDelete = Janus.Windows.GridEX.InheritableBoolean.True;
+                        }
                         this.grdAnswerFile.NewRowPosition = Janus.Windows.GridEX.NewRowPosition.AfterCurrentRow;
                         this.grdAnswerFile.RecordNavigator = true;
                     }
@@ -372,7 +376,8 @@ namespace SytaZo.File.Answer.UserControls
             {
                 MessageBox.Show(er.Message);
             }
-            this.grdAnswerFile.AllowEdit = Janus.Windows.GridEX.InheritableBoolean.True;
+            if (this.grdAnswerFile.AllowEdit != Janus.Windows.GridEX.InheritableBoolean.False)
+                this.grdAnswerFile.AllowEdit = Janus.Windows.GridEX.InheritableBoolean.True;
             this.grdAnswerFile.Visible = true;
             this.grdAnswerFile.ResumeLayout();
         }
@@ -433,6 +438,7 @@ namespace SytaZo.File.Answer.UserControls
                     int rowheight = grdAnswerFile.Tables[0].RowHeight;
                     cell.Text = "";
                     Image PictureData = img.GetThumbnailImage(24, 24, ThumbnailCallback, new IntPtr());
+                    img.Dispose();
                     cell.Image = PictureData;
                 }
             }
@@ -518,8 +524,8 @@ namespace SytaZo.File.Answer.UserControls
 
         public bool ShowTitle
         {
-            get { return this.pnlTop.Closed; }
-            set { this.pnlTop.Closed = value; }
+            get { return !this.pnlTop.Closed; }
+            set { this.pnlTop.Closed = !value; }
         }
         public string Title
         {

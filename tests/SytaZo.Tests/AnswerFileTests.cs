@@ -3,6 +3,7 @@ using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
+using System.Xml.Linq;
 using SytaZo.File.Answer.UserControls;
 using Xunit;
 
@@ -64,6 +65,16 @@ namespace SytaZo.Tests
                     answer.ReadXML(Answers);
                     Assert.Equal(new[] { "Child" }, tree.Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
                     Assert.Equal("Ann", answer.grdAnswerFile.GetValue("Name"));
+
+                    // A read-only control stays so when a file is shown.
+                    answer.AllowEdit = false;
+                    answer.ReadXML(Answers);
+                    Assert.False(answer.AllowEdit);
+                    tree.SelectedNode = tree.Nodes[0].Nodes[0];
+                    ControlTree.Raise(tree, "OnNodeMouseClick", new TreeNodeMouseClickEventArgs(tree.SelectedNode, MouseButtons.Left, 1, 0, 0));
+                    Assert.Equal("Child", answer.grdAnswerFile.DataMember);
+                    Assert.False(answer.AllowEdit);
+                    Assert.Equal(Janus.Windows.GridEX.InheritableBoolean.False, answer.grdAnswerFile.AllowDelete);
                 }
             }
             finally
@@ -78,7 +89,8 @@ namespace SytaZo.Tests
             string file = Path.GetTempFileName(), other = Path.GetTempFileName();
             try
             {
-                System.IO.File.WriteAllText(file, Answers);
+                // A table may hold a field named File.
+                System.IO.File.WriteAllText(file, Answers.Replace("</File>", "<Attachment><File>a.doc</File></Attachment></File>"));
                 using (var form = new Form())
                 {
                     AnswerFile answer = Shown(form);
@@ -89,6 +101,7 @@ namespace SytaZo.Tests
                     answer.Save();
                 }
 
+                Assert.Equal("a.doc", XDocument.Load(file).Root.Element("Attachment").Element("File").Value);
                 foreach (string saved in new[] { file, other })
                 {
                     var reread = new AnswerFile { FileName = saved };
