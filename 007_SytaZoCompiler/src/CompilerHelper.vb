@@ -11,8 +11,9 @@ Public Module CompilerHelper
                 'Ничего не делаем, поскольку "Шаблон" не изменился
             Else
                 Compiler.Code = Script
-                Compiler.Compile()
+                Return Compiler.Compile()
             End If
+            Return True
         Catch ex As Exception
             Throw ex
         End Try

@@ -245,7 +245,7 @@ Public Class Complier
                 cpd = New Microsoft.VisualBasic.VBCodeProvider
                 ic = cpd.CreateCompiler
                 cr = ic.CompileAssemblyFromSource(myCp, Me.CompileCode)
-                IsCompiled = True
+                IsCompiled = Not cr.Errors.HasErrors
             Catch ex As Exception
                 Throw ex
             End Try
@@ -266,9 +266,6 @@ Public Class Complier
                     Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", err.Line, err.Column, err.ErrorNumber, err.ErrorText))
 
                 End If
-                RaiseEvent OnError(Me.Errors)
-
-                Return False
 
             Next
 
@@ -283,6 +280,8 @@ Public Class Complier
                 Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", "", "", "", "Success - Script has been Compiled :)"))
                 Return True
             End If
+            RaiseEvent OnError(Me.Errors)
+            Return False
         Catch ex As Exception
             Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", "", "", "", ex.Message))
             RaiseEvent OnError(Me.Errors)
@@ -342,7 +341,7 @@ Public Class Complier
                 cpd = New Microsoft.VisualBasic.VBCodeProvider
                 ic = cpd.CreateCompiler
                 cr = ic.CompileAssemblyFromSource(myCp, Me.CompileCode)
-                IsCompiled = True
+                IsCompiled = Not cr.Errors.HasErrors
                 myCp.TempFiles.Delete()
             Catch ex As Exception
                 Throw ex
@@ -362,9 +361,6 @@ Public Class Complier
                     Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", err.Line - NumberOfLineHeaders, err.Column, err.ErrorNumber, err.ErrorText))
 
                 End If
-                RaiseEvent OnError(Me.Errors)
-
-                Return False
 
             Next
 
@@ -375,6 +371,8 @@ Public Class Complier
                 Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", "", "", "", "Success - Script has been Compiled :)"))
                 Return True
             End If
+            RaiseEvent OnError(Me.Errors)
+            Return False
         Catch ex As Exception
             Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", "", "", "", ex.Message))
             RaiseEvent OnError(Me.Errors)
@@ -423,7 +421,7 @@ Public Class Complier
                 cpd = New Microsoft.VisualBasic.VBCodeProvider
                 ic = cpd.CreateCompiler
                 cr = ic.CompileAssemblyFromSource(myCp, code)
-                IsCompiled = True
+                IsCompiled = Not cr.Errors.HasErrors
             Catch ex As Exception
                 Throw ex
             End Try
@@ -442,9 +440,6 @@ Public Class Complier
                     Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", err.Line, err.Column, err.ErrorNumber, err.ErrorText))
 
                 End If
-                RaiseEvent OnError(Me.Errors)
-
-                Return False
 
             Next
 
@@ -455,6 +450,8 @@ Public Class Complier
                 Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", "", "", "", "Success - Script has been Compiled :)"))
                 Return True
             End If
+            RaiseEvent OnError(Me.Errors)
+            Return False
         Catch ex As Exception
             Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", "", "", "", ex.Message))
             RaiseEvent OnError(Me.Errors)
@@ -503,7 +500,7 @@ Public Class Complier
                 ' From here on, Errors refers to the collection held by the script instance, not
                 ' the one this class created.
                 Errors = GetProperty("Errors")
-                Dim item As String = "Error in " & FunctionName & System.Environment.NewLine & ex.InnerException.ToString
+                Dim item As String = "Error in " & FunctionName & System.Environment.NewLine & If(ex.InnerException, ex).ToString
 
                 Errors.Add(item)
                 For Each sItem As String In Errors
@@ -542,6 +539,8 @@ Public Class Complier
 
             Catch ex As Exception
                 If Not ex.Message = "Exception has been thrown by the target of an invocation." Then Errors.Add(ex.Message)
+                ' A script whose Errors cannot be read leaves this class's own list in use.
+                If PropertyName = "Errors" Then Return Errors
                 Errors = GetProperty("Errors")
                 For Each sItem As String In Errors
                     Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", "", "", "", "Error in " & PropertyName & " :" & sItem))

@@ -42,7 +42,7 @@ Public Class Evaluator
     Public Shared Function EvalToDouble(ByVal statement As String) As Double
         Dim returnValue As String = EvalToString(statement)
 
-        Return Double.Parse(returnValue)
+        Return Double.Parse(returnValue, System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Public Shared Function EvalToString(ByVal statement As String) As String

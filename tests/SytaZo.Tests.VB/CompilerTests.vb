@@ -40,7 +40,7 @@ Public Class CompilerTests
             "    Return «Name».Text & "" "" & ParentForm.Total.Text" & vbLf &
             "End Function"
 
-        CompilerHelper.Compile(compiler, script)
+        Assert.True(CompilerHelper.Compile(compiler, script))
         Assert.Empty(compiler.Errors)
         compiler.Forms = form : compiler.MainForm = main
         Assert.True(CompilerHelper.RunFunction(compiler, "Summary"))
@@ -53,10 +53,18 @@ Public Class CompilerTests
         CompilerHelper.RunFunction(compiler, "Summary")
         Assert.Equal("BOB 12", compiler.ReturnValue)
 
-        CompilerHelper.Compile(compiler, "Public Function Broken() As String" & vbLf & "    Return Missing" & vbLf & "End Function")
+        Assert.False(CompilerHelper.Compile(compiler, "Public Function Broken() As String" & vbLf & "    Return Missing" & vbLf & "    Return Lost" & vbLf & "End Function"))
+        Assert.False(compiler.IsCompiled)
+        Assert.Equal(2, compiler.Errors.Count)
         Assert.StartsWith("Line 2,", CStr(compiler.Errors(1)))
+        Assert.StartsWith("Line 3,", CStr(compiler.Errors(2)))
         Assert.False(CompilerHelper.RunFunction(compiler, "Summary"))
         Assert.Equal("BOB 12", compiler.ReturnValue)
+
+        ' A warning alone does not stop the script from running.
+        Assert.True(CompilerHelper.Compile(compiler, "Public Function Warned() As String" & vbLf & "    Dim unused As Integer" & vbLf & "    Return ""ok""" & vbLf & "End Function"))
+        Assert.True(CompilerHelper.RunFunction(compiler, "Warned"))
+        Assert.Equal("ok", compiler.ReturnValue)
     End Sub
 
     <Fact>
@@ -72,12 +80,32 @@ Public Class CompilerTests
         loaded.LoadAssembly(file)
         Assert.Equal(5, loaded.GetProperty("Total"))
         IO.File.Delete(file)
+
+        ' Every error is reported, a warning alone builds, and source with no Forms class reports
+        ' the calls made on it.
+        Assert.False(compiler.Compile(file, "Public Class Forms" & vbLf & "    Public A As Missing" & vbLf & "    Public B As Lost" & vbLf & "End Class"))
+        Assert.False(compiler.IsCompiled)
+        Assert.Equal(2, compiler.Errors.Count)
+        Dim other As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".dll")
+        Assert.True(compiler.Compile(other, "Public Class Other" & vbLf & "    Function F() As Integer" & vbLf & "        Dim unused As Integer" & vbLf & "    End Function" & vbLf & "End Class"))
+        Assert.True(compiler.IsCompiled)
+        compiler.RunFunction("Go")
+        Assert.Contains(compiler.Warnings.Cast(Of String)(), Function(w) w.Contains("Error in Go"))
+        Assert.Null(compiler.GetProperty("Total"))
+        IO.File.Delete(other)
     End Sub
 
     <Fact>
     Public Sub ExpressionsEvaluateToTheirTypes()
         Assert.Equal(42, Evaluator.EvalToInteger("6*7"))
         Assert.Equal(3.5, Evaluator.EvalToDouble("7/2"))
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Equal(3.5, Evaluator.EvalToDouble("7/2"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Assert.False(Evaluator.EvalToBoolean("1>2"))
         Assert.True(Evaluator.EvalToBoolean("2>1"))
         Assert.False(Evaluator.EvalToBoolean("1>"))
