@@ -142,10 +142,12 @@ Public Class MailMessage
             ' An unrecognized EmailClient value matches no case, and nothing is shown or sent.
             Select Case EmailClient
                 Case "Mapi"
+                    _MessageType = MessageTypes.Mapi
                     Call HandleMAPI()
                 Case "OutLook"
                     HandleOutLook()
                 Case "Lotus Notes"
+                    _MessageType = MessageTypes.LotusNotes
                     Call HandleLotusNotes()
             End Select
         Catch e As Exception
@@ -269,6 +271,8 @@ Public Class MailMessage
                         Call ShowMapiError()
                         Exit Sub
                     End If
+                Else
+                    Call ShowMapiError()
                 End If
             Else
                 ShowMapiError()

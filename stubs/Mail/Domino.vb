@@ -88,10 +88,6 @@ Namespace Global.Domino
 
     Public Class NotesItem
         Public Name, Text As String
-
-        Public Shared Widening Operator CType(ByVal item As NotesItem) As String
-            Return item.Text
-        End Operator
     End Class
 
     Public Class NotesRichTextItem

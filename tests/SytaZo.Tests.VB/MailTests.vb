@@ -77,15 +77,28 @@ Public Class MailTests
         Dim message As MailMessage = NewMessage(QuestionFileProperties.Action.None)
         Assert.Equal(MailMessage.MessageTypes.Mapi, message.Messagetype)
         General.Default.EmailClient = "Lotus Notes"
+        IO.File.WriteAllText(Path.Combine(folder, "b.txt"), "note")
+        message.AddAttachment(Path.Combine(folder, "b.txt"), "b.txt")
 
         Assert.Empty(Show(message))
 
         Dim memo As String = Written("Drafts")
-        For Each field As String In {"Form: Memo", "Subject: Lease", "SendTo: bob@example.com", "CopyTo: cy@example.com", "di@example.com", "ann@example.com",
-                                     "text/HTML;charset=UTF-8", "<p>Signed</p>", "attachment; filename=" & folder & "\a.doc;", attachment}
+        For Each field As String In {"Form: Memo", "Subject: Lease", "SendTo: bob@example.com", "CopyTo: cy@example.com", "BlindCopyTo: di@example.com", "ann@example.com",
+                                     "text/HTML;charset=UTF-8", "<p>Signed</p>", "attachment; filename=""a.doc"";", "Content-Type: application/msword",
+                                     attachment, "attachment; filename=""b.txt"";", "Content-Type: text/plain"}
             Assert.Contains(field, memo)
         Next
         Assert.False(Directory.Exists(Path.Combine(folder, "Shown")))
+    End Sub
+
+    <Fact>
+    Public Sub AnAttachmentNotesCannotOpenIsReportedAndTheMemoIsStillSaved()
+        General.Default.EmailClient = "Lotus Notes"
+        Dim message As MailMessage = NewMessage(QuestionFileProperties.Action.None)
+        message.AddAttachment(Path.Combine(folder, "missing.doc"), "missing.doc")
+
+        Assert.Equal(2, Show(message).Count)
+        Assert.Contains("filename=""missing.doc""", Written("Drafts"))
     End Sub
 
     <Fact>

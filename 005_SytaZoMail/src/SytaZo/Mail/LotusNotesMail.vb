@@ -125,6 +125,7 @@ Friend Class LotusNotesMail
             results.Close()
             results.Truncate()
             _NotesSession.ConvertMime = True
+            Me._HTMLBody = value
 
         End Set
     End Property
@@ -134,7 +135,7 @@ Friend Class LotusNotesMail
             Return Me._Subject
         End Get
         Set(ByVal value As String)
-            Me._Subject = CType(Me._NotesDocument.ReplaceItemValue("Subject", value), String)
+            Me._Subject = Me._NotesDocument.ReplaceItemValue("Subject", value).Text
         End Set
     End Property
 
@@ -143,7 +144,7 @@ Friend Class LotusNotesMail
             Return Me._SendTo
         End Get
         Set(ByVal value As String)
-            Me._SendTo = CType(Me._NotesDocument.ReplaceItemValue("SendTo", value), String)
+            Me._SendTo = Me._NotesDocument.ReplaceItemValue("SendTo", value).Text
         End Set
     End Property
 
@@ -152,7 +153,7 @@ Friend Class LotusNotesMail
             Return Me._CopyTo
         End Get
         Set(ByVal value As String)
-            Me._CopyTo = CType(Me._NotesDocument.ReplaceItemValue("CopyTo", value), String)
+            Me._CopyTo = Me._NotesDocument.ReplaceItemValue("CopyTo", value).Text
         End Set
     End Property
 
@@ -161,7 +162,7 @@ Friend Class LotusNotesMail
             Return Me._BlindCopyTo
         End Get
         Set(ByVal value As String)
-            Me._BlindCopyTo = CType(Me._NotesDocument.ReplaceItemValue("BlindCopyTo ", value), String)
+            Me._BlindCopyTo = Me._NotesDocument.ReplaceItemValue("BlindCopyTo", value).Text
         End Set
     End Property
 
@@ -170,7 +171,7 @@ Friend Class LotusNotesMail
             Return Me._From
         End Get
         Set(ByVal value As String)
-            Me._From = CType(Me._NotesDocument.ReplaceItemValue("From ", value), String)
+            Me._From = Me._NotesDocument.ReplaceItemValue("From", value).Text
         End Set
     End Property
 
@@ -209,7 +210,7 @@ Friend Class LotusNotesMail
     End Sub
 
     ''' <summary>
-    ''' fName is both the file that is read and the filename written into the header. A relative
+    ''' fName is the file that is read, and its name alone is written into the header. A relative
     ''' path resolves against the current directory.
     ''' </summary>
     Public Sub AddAttachment(ByVal fName As String, ByVal fDesc As String)
@@ -227,19 +228,19 @@ Friend Class LotusNotesMail
         mimeType = entity.CreateHeader("Content-Type")
         mimeType.SetHeaderVal("multipart/mixed")
         mimeType = entity.CreateHeader("Content-Disposition")
-        ' A full path in fName becomes part of the filename parameter.
-        mimeType.SetHeaderValAndParams("attachment; filename=" & fName & ";")
+        ' The filename parameter is the file's name alone, quoted.
+        mimeType.SetHeaderValAndParams("attachment; filename=""" & Path.GetFileName(fName) & """;")
         results = _NotesSession.CreateStream()
         If results.Open(fName, "binary") = 0 Then
-            Print("Open failed")
+            MessageBox.Show("Open failed")
         End If
 
         If (results.Bytes = 0) Then
-            Print("File has no content")
+            MessageBox.Show("File has no content")
         End If
 
-        ' The content type is always application/msword, whatever the file's extension.
-        entity.SetContentFromBytes(results, "application/msword", Domino.MIME_ENCODING.ENC_IDENTITY_BINARY)
+        ' The content type follows the file's extension, e.g. application/msword for a .doc.
+        entity.SetContentFromBytes(results, System.Web.MimeMapping.GetMimeMapping(fName), Domino.MIME_ENCODING.ENC_IDENTITY_BINARY)
 
 
         results.Close()
@@ -290,6 +291,8 @@ Friend Class LotusNotesMail
                 rtnValue = key.GetValue("path").ToString
             End If
         Catch ex As Exception
+        Finally
+            If Not key Is Nothing Then key.Close()
         End Try
 
         Return rtnValue

@@ -97,6 +97,7 @@ Friend Class OutLook
         ' The file is attached to the item at once, so this must be called before Create releases
         ' it.
         Me._Item.Attachments.Add(strPath, , , strName)
+        Return True
     End Function
 
     ''' <summary>
