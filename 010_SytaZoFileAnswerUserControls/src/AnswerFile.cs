@@ -582,6 +582,8 @@ namespace SytaZo.File.Answer.UserControls
             {
                 var ib = new SytaZo.Controls.InputBox("Field Name");
                 string field = ib.ShowInputBox("Column Name", "Enter the name for the new field Name.", "FieldName");
+                if (field == "")
+                    return;
                 Info.Tables["File"].Columns.Add(field);
 
 

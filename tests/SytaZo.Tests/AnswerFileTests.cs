@@ -125,6 +125,8 @@ namespace SytaZo.Tests
                 answer.ReadXML(Answers);
                 DataColumnCollection columns = answer.Info.Tables["File"].Columns;
 
+                Dialogs.Answer(() => Click(answer, "Add Field"), DialogResult.Cancel);
+                Assert.Equal(new[] { "Name", "File_Id" }, columns.Cast<DataColumn>().Select(c => c.ColumnName));
                 Assert.Equal(new[] { "Field Name" }, Dialogs.Answer(() => Click(answer, "Add Field"), DialogResult.OK));
                 Assert.Contains("FieldName", columns.Cast<DataColumn>().Select(c => c.ColumnName));
 
