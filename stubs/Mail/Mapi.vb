@@ -1,5 +1,5 @@
 ' Stand-in for the MAPI wrapper (NetMAPI, MAPIMessage) over Windows' Simple/Extended MAPI that
-' 005 SytaZo.Mail imports from its own namespace SytaZo.Mail.SytaZo.MAPI. Windows MAPI cannot be had
+' SytaZo.Mail imports from its own namespace SytaZo.Mail.SytaZo.MAPI. Windows MAPI cannot be had
 ' here: the session always opens, and a message that is shown, saved to the outbox or sent is
 ' written to the Shown, Outbox or Sent folder of the mail folder (MailFolder.vb).
 Imports SytaZo.Stubs.Mail

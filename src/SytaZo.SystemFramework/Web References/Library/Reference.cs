@@ -86,7 +86,7 @@ namespace Qualetra.Library {
         }
         
         /// <summary>
-        /// The reviewers of a file under the name 009's ucUsers calls: the FileReviewersGet call.
+        /// The reviewers of a file under the name SytaZo.DocumentServices' ucUsers calls: the FileReviewersGet call.
         /// </summary>
         public System.Data.DataSet FilesReviewerGet(string fileId, string user) {
             return this.FileReviewersGet(fileId, user);
