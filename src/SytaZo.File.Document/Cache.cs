@@ -34,9 +34,7 @@ namespace SytaZo.File
 		{
 			get
 			{
-				string CacheDirectory = "";
-				CacheDirectory = Path.GetDirectoryName(Application.ExecutablePath) + @"\Cache";
-				return CacheDirectory;
+				return Path.GetDirectoryName(Application.ExecutablePath) + @"\Cache";
 			}
 		}
 
@@ -277,10 +275,8 @@ namespace SytaZo.File
 
 		private static int FormGetCurrVersionNumber(string formid)
 		{
-			int versionNumber = 0;
 			Library.Library library = new Library.Library();
-			versionNumber = library.FileGetCurrVersionNumber(formid);
-			return versionNumber;
+			return library.FileGetCurrVersionNumber(formid);
 		}
 
 
@@ -304,9 +300,8 @@ namespace SytaZo.File
 				Directory.CreateDirectory(CacheDirectory);
 			}
 
-			FileStream fs = null;
 			// FileMode.Create overwrites an existing cache entry with the same id and extension.
-			fs = new FileStream(CacheDirectory + @"\" + id + ext, FileMode.Create);
+			FileStream fs = new FileStream(CacheDirectory + @"\" + id + ext, FileMode.Create);
 
 			data = Encrypt.Encrypt(data,Keys.KeySytaZoWebServices);
 

@@ -31,51 +31,38 @@ namespace SytaZo.File.Document
 
 		private void OpenDoc (string id)
 		{
-			try
+			// FormID must be set before Status is read, because Status looks up the server
+			// status for this id.
+			FormID = id;
+			byte[] data = Cache.UserDocumentGet(id);
+			// Saving with a ".dot" extension and the "new" verb makes the word processor open
+			// a new document based on the file rather than the file itself.
+			string tempsavepath = SystemFramework.FileManager.getTempSaveName(".dot");
+					
+			if (data != null)
 			{
-				// FormID must be set before Status is read, because Status looks up the server
-				// status for this id.
-				FormID = id;
-				byte[] data = Cache.UserDocumentGet(id);
-				// Saving with a ".dot" extension and the "new" verb makes the word processor open
-				// a new document based on the file rather than the file itself.
-				string tempsavepath = SystemFramework.FileManager.getTempSaveName(".dot");
-						
-				if (data != null)
-				{
-					FileStream fs = null;
-					fs = new FileStream (tempsavepath, FileMode.Create);
-					fs.Write (data,0,data.Length);
-					fs.Close();
-				}
-				
-				ProcessStartInfo pr = new ProcessStartInfo();
-				pr.Verb="new";
-				pr.FileName=tempsavepath ;
+				FileStream fs = new FileStream (tempsavepath, FileMode.Create);
+				fs.Write (data,0,data.Length);
+				fs.Close();
+			}
+			
+			ProcessStartInfo pr = new ProcessStartInfo();
+			pr.Verb="new";
+			pr.FileName=tempsavepath ;
 
-				System.Diagnostics.Process.Start(pr);
-			}
-			finally
-			{
-			}
+			System.Diagnostics.Process.Start(pr);
 		}
 
 		private void OpenPDF (string id)
 		{
 			FormID = id;
-			try
+			if (SystemFramework.Helper.License.License.isOnline)
 			{
-				if (SystemFramework.Helper.License.License.isOnline)
-				{
-					OpenPDFOnline (id);
-				}
-				else
-				{
-					OpenPDFLocal (id);
-				}
+				OpenPDFOnline (id);
 			}
-			finally
+			else
 			{
+				OpenPDFLocal (id);
 			}
 		}
 
@@ -92,8 +79,7 @@ namespace SytaZo.File.Document
 
 			if (data != null)
 			{
-				FileStream fs = null;
-				fs = new FileStream (filepath, FileMode.Create);
+				FileStream fs = new FileStream (filepath, FileMode.Create);
 				fs.Write (data,0,data.Length);
 				fs.Close();
 			}
@@ -141,8 +127,7 @@ namespace SytaZo.File.Document
 
 			if (data != null)
 			{
-				FileStream fs = null;
-				fs = new FileStream (filepath, FileMode.Create);
+				FileStream fs = new FileStream (filepath, FileMode.Create);
 				fs.Write (data,0,data.Length);
 				fs.Close();
 			}
@@ -158,22 +143,15 @@ namespace SytaZo.File.Document
 		public void Open(string formid)
 		{
 			
-			try
+			FormID = formid;
+			byte[] data = Cache.UserDocumentGet(formid);
+			string tempsavepath = SystemFramework.FileManager.getTempSaveName(".doc");
+					
+			if (data != null)
 			{
-				FormID = formid;
-				byte[] data = Cache.UserDocumentGet(formid);
-				string tempsavepath = SystemFramework.FileManager.getTempSaveName(".doc");
-						
-				if (data != null)
-				{
-					FileStream fs = null;
-					fs = new FileStream (tempsavepath, FileMode.Create);
-					fs.Write (data,0,data.Length);
-					fs.Close();
-				}
-			}
-			finally
-			{
+				FileStream fs = new FileStream (tempsavepath, FileMode.Create);
+				fs.Write (data,0,data.Length);
+				fs.Close();
 			}
 		}
 
@@ -183,7 +161,6 @@ namespace SytaZo.File.Document
 			set {_formid = value;}
 		}
 
-		private string _status = "Review";		
 		/// <summary>
 		/// Each read calls the user service again, so OpenPDFLocal's two checks may make two
 		/// service calls.
@@ -193,8 +170,7 @@ namespace SytaZo.File.Document
 			get
 			{
 				SytaZo.User.User user = new SytaZo.User.User();
-				_status = user.FileGetStatus(FormID);
-				return _status;
+				return user.FileGetStatus(FormID);
 			}
 		}
 	}

@@ -339,10 +339,6 @@ namespace SytaZo.File.Info.UserControls
             {
                 // Controlamos la excepción pero no hacemos nada
             }
-            finally
-            {
-
-            }
         }
 
         /// <summary>
@@ -411,10 +407,6 @@ namespace SytaZo.File.Info.UserControls
                 // Si se produce un error lo visualizamos
                 MessageBox.Show(ex.Message);
             }
-            finally
-            {
-
-            }
         }
 
         private void LoadAnswerFileGrid(string tblName)
@@ -446,24 +438,23 @@ namespace SytaZo.File.Info.UserControls
                 // Procesamos los eventos para poder ver la jerarquia correctamente
                 System.Windows.Forms.Application.DoEvents();
 
-                int ColumnCount = grdAnswerFile.Tables[0].Columns.Count;
                 grdAnswerFile.Tables[0].PreviewRow = true;
-                foreach (Janus.Windows.GridEX.GridEXTable tlb in grdAnswerFile.Tables)
+                foreach (Janus.Windows.GridEX.GridEXTable table in grdAnswerFile.Tables)
                 {
                     // ReadXml adds "<parent>_Id" style columns to link nested tables, as with
                     // File_Id. These key columns carry no answer data, so they are hidden from the
                     // cards.
-                    if (tlb.Columns.Contains("ID"))
+                    if (table.Columns.Contains("ID"))
                     {
-                        tlb.Columns["ID"].Visible = false;
-                        tlb.Columns["ID"].PrintMode = Janus.Windows.GridEX.ColumnPrintMode.AllPages;
+                        table.Columns["ID"].Visible = false;
+                        table.Columns["ID"].PrintMode = Janus.Windows.GridEX.ColumnPrintMode.AllPages;
                     }
-                    if (tlb.Columns.Contains("ParentID"))
+                    if (table.Columns.Contains("ParentID"))
                     {
-                        tlb.Columns["ParentID"].Visible = false;
-                        tlb.Columns["ParentID"].PrintMode = Janus.Windows.GridEX.ColumnPrintMode.AllPages;
+                        table.Columns["ParentID"].Visible = false;
+                        table.Columns["ParentID"].PrintMode = Janus.Windows.GridEX.ColumnPrintMode.AllPages;
                     }
-                    foreach (Janus.Windows.GridEX.GridEXColumn col in tlb.Columns)
+                    foreach (Janus.Windows.GridEX.GridEXColumn col in table.Columns)
                         if (col.Key.EndsWith("_Id"))
                         {
                             col.Visible = false;

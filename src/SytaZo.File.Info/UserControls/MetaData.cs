@@ -54,11 +54,8 @@ namespace SytaZo.File.Info.UserControls
         {
             get
             {
-                string metadata  = "";
                 // Serializes the current DataSet contents, including edits made in the card.
-                metadata = dsMetaData.GetXml();
-
-                return metadata;
+                return dsMetaData.GetXml();
             }
             set
             {
