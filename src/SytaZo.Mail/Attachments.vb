@@ -3,22 +3,18 @@ Public Class Attachment
     Public FileDesc As String
 End Class
 
-''' <summary>
-''' Inside this class Attachment names the type parameter, not the Attachment class, so Item and Add
-''' work on the supplied type argument.
-''' </summary>
-Public Class Attachments(Of Attachment)
+Public Class Attachments(Of T)
     Inherits CollectionBase
 
-    Public Default Property Item(ByVal index As Integer) As Attachment
+    Public Default Property Item(ByVal index As Integer) As T
         Get
-            Return CType(List(index), Attachment)
+            Return CType(List(index), T)
         End Get
-        Set(ByVal Value As Attachment)
+        Set(ByVal Value As T)
             List(index) = Value
         End Set
     End Property
-    Public Function Add(ByVal item As Attachment) As Integer
+    Public Function Add(ByVal item As T) As Integer
         Return (List.Add(item))
     End Function
 

@@ -154,8 +154,6 @@ Public Class MailMessage
             ' Errors are reported to the user rather than rethrown, so callers never see an
             ' exception.
             System.Windows.Forms.MessageBox.Show(e.Message)
-        Finally
-
         End Try
         ' Always True, whether or not any client ran or an error occurred.
         Return (True)
@@ -168,8 +166,7 @@ Public Class MailMessage
     ''' </summary>
     Private Sub HandleLotusNotes()
         Dim Server As String = Global.SytaZo.SystemFramework.Properties.General.Default.LotusNotesServer
-        Dim Password As String
-        Password = Global.SytaZo.SystemFramework.Properties.General.Default.LotusNotesPassword
+        Dim Password As String = Global.SytaZo.SystemFramework.Properties.General.Default.LotusNotesPassword
 
         Dim LotusNoteEmail As New Global.SytaZo.Mail.SytaZo.Mail.LotusNotesMail(Password, Server, True)
         LotusNoteEmail.From = Me.SenderEmail
@@ -185,8 +182,7 @@ Public Class MailMessage
             LotusNoteEmail.AddAttachment(Attach.FileName, Attach.FileDesc)
         Next
 
-        Dim FileName As String
-        FileName = ""
+        Dim FileName As String = ""
         LotusNoteEmail.SaveEmail(FileName)
         LotusNoteEmail.ShowMessage()
     End Sub

@@ -27,10 +27,10 @@ Friend Class LotusNotesMail
     Private _NotesDatabase As Domino.NotesDatabase
     Private _NotesDocument As Domino.NotesDocument
     Private _body As Domino.NotesMIMEEntity
-    Private _NotesRichTextltem As Domino.NotesRichTextItem
+    Private _NotesRichTextItem As Domino.NotesRichTextItem
     Private _NotesItem As Domino.NotesItem
 
-    Private _lotusCientPassword As String = Nothing
+    Private _lotusClientPassword As String = Nothing
     Private _lotusnotesserverName As String = Nothing
     Private _MailDBName As String = Nothing
     Private _IsfetchServerData As Boolean = False
@@ -43,7 +43,7 @@ Friend Class LotusNotesMail
     Private _From As String = ""
 
     Public Sub New(ByVal Password As String, ByVal ServerName As String, ByVal isFetchServerData As Boolean)
-        _lotusCientPassword = Password
+        _lotusClientPassword = Password
         _lotusnotesserverName = ServerName
         _IsfetchServerData = isFetchServerData
 
@@ -67,7 +67,7 @@ Friend Class LotusNotesMail
 
     Public ReadOnly Property ClientPassword() As String
         Get
-            Return Me._lotusCientPassword
+            Return Me._lotusClientPassword
         End Get
     End Property
 
@@ -194,8 +194,8 @@ Friend Class LotusNotesMail
             If (Not (Me._NotesItem Is Nothing)) Then
                 Me._NotesItem = Nothing
             End If
-            If (Not (Me._NotesRichTextltem Is Nothing)) Then
-                Me._NotesRichTextltem = Nothing
+            If (Not (Me._NotesRichTextItem Is Nothing)) Then
+                Me._NotesRichTextItem = Nothing
             End If
             If (Not (Me._NotesDocument Is Nothing)) Then
                 Me._NotesDocument = Nothing
@@ -260,16 +260,12 @@ Friend Class LotusNotesMail
                 ' The registry path must end with a separator, e.g. "C:\Notes\" becomes
                 ' "C:\Notes\notes".
                 lotusPath = lotusPath & "notes"
-                Dim Lotusprocess As New Process
-
                 Process.Start(lotusPath, Me.DocumentURL)
                 Threading.Thread.Sleep(500)
             Else
                 Throw New Exception("Lotus Notes client not installed in the system")
             End If
         Catch ex As Exception
-        Finally
-
         End Try
         Return True
     End Function
@@ -284,9 +280,7 @@ Friend Class LotusNotesMail
         Dim rtnValue As String = ""
 
         Try
-            Dim localMachine As RegistryKey
-            localMachine = Registry.LocalMachine
-            key = localMachine.OpenSubKey("SOFTWARE\Lotus\Notes")
+            key = Registry.LocalMachine.OpenSubKey("SOFTWARE\Lotus\Notes")
             If Not key Is Nothing Then
                 rtnValue = key.GetValue("path").ToString
             End If

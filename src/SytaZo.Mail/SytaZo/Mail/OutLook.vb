@@ -104,15 +104,10 @@ Friend Class OutLook
     ''' Create can run only once per instance, because it releases the mail item.
     ''' </summary>
     Public Sub Create()
-        Dim strTo As String = Me.SendTo
-        Dim strBcc As String = Me.BlindCopyTo
-        Dim strcc As String = Me._CopyTo
-        Dim strSubject As String = Me.SubJect
-        Dim strFilename As String = "HTMLPage1.htm"
-        Me._Item.[To] = strTo
-        Me._Item.Bcc = strBcc
-        Me._Item.Cc = strcc
-        Me._Item.Subject = strSubject
+        Me._Item.[To] = Me.SendTo
+        Me._Item.Bcc = Me.BlindCopyTo
+        Me._Item.Cc = Me._CopyTo
+        Me._Item.Subject = Me.SubJect
         ' Sets HTML format before the body is assigned.
         Me._Item.BodyFormat = OlBodyFormat.olFormatHTML
 
@@ -138,8 +133,6 @@ Friend Class OutLook
     End Sub
 
     Private Sub wApp_Close(ByRef e As Boolean)
-
-        Dim missing As Object = System.Reflection.Missing.Value
         Me._App.Quit()
     End Sub
 
@@ -151,16 +144,13 @@ Friend Class OutLook
 
 
         Dim strbuilder As String = ""
-        Dim hello As String = ""
         If "" = filename Then
             filename = "HTMLPage1.htm"
 
         End If
-        Dim fileStream As IO.Stream
-        fileStream = System.IO.File.OpenRead(filename)
+        Dim fileStream As IO.Stream = System.IO.File.OpenRead(filename)
         Dim streamReader As New IO.StreamReader(fileStream)
-        hello = streamReader.ReadToEnd()
-        strbuilder &= hello
+        strbuilder &= streamReader.ReadToEnd()
         streamReader.Close()
         Return strbuilder
 
