@@ -133,13 +133,11 @@ Public Class Complier
             Dim qua As String = Chr(34)
             m_CompileCode = m_CompileCode.Replace("«", "Field(" & qua)
             m_CompileCode = m_CompileCode.Replace("»", qua & ")")
-            Dim rx As New Regex("fld\.(?<Name>\w+)", RegexOptions.IgnoreCase)
 
             ' This static Regex.Replace call has no options, so only the exact lowercase prefix
             ' fld. is rewritten; the ParentForm pass below ignores case.
             m_CompileCode = Regex.Replace(m_CompileCode, "fld\.(?<Name>\w+)", "Field(" & qua & "${Name}" & qua & ")")
 
-            rx = New Regex("ParentForm\.(?<Name>\w+)", RegexOptions.IgnoreCase)
             m_CompileCode = Regex.Replace(m_CompileCode, "ParentForm\.(?<Name>\w+)", "MainFormField(" & qua & "${Name}" & qua & ")", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             Return m_CompileCode
         End Get
@@ -206,14 +204,12 @@ Public Class Complier
 
 
         Try
-            Dim myFileName As String
-            myFileName = fName
             Dim myCp As New System.CodeDom.Compiler.CompilerParameters
             myCp.GenerateInMemory = True
             myCp.GenerateExecutable = False
             myCp.IncludeDebugInformation = True
             myCp.TempFiles.KeepFiles = False
-            myCp.OutputAssembly = myFileName
+            myCp.OutputAssembly = fName
             myCp.TreatWarningsAsErrors = False
             myCp.WarningLevel = 4
 
@@ -388,13 +384,11 @@ Public Class Complier
 
 
         Try
-            Dim myFileName As String
-            myFileName = fName
             Dim myCp As New System.CodeDom.Compiler.CompilerParameters
             myCp.GenerateExecutable = False
             myCp.IncludeDebugInformation = False
             myCp.TempFiles.KeepFiles = False
-            myCp.OutputAssembly = myFileName
+            myCp.OutputAssembly = fName
             myCp.TreatWarningsAsErrors = False
             myCp.WarningLevel = 4
 
@@ -480,8 +474,7 @@ Public Class Complier
 
         Else
             Try
-                Dim myType As Type
-                myType = myAssembly.GetType("Forms")
+                Dim myType As Type = myAssembly.GetType("Forms")
                 ' If no public method has this name, nothing runs and no warning is added.
                 ' ReturnValue keeps its previous value then, and also when the method returns
                 ' Nothing.
@@ -519,22 +512,15 @@ Public Class Complier
         ' the compile success line. The Inserts, XMLData and similar properties go through here
         ' too.
         Warnings = New Collection
-        Dim res As Object
         If myAssembly Is Nothing Then
             Me.Warnings.Add(String.Format("Line {0}, Col {1}: Error {2} - {3}", "", "", "", "Script has not been compiled"))
             RaiseEvent OnError(Me.Errors)
         Else
 
             Try
-                Dim myType As Type
-                myType = myAssembly.GetType("Forms")
+                Dim myType As Type = myAssembly.GetType("Forms")
 
-                res = myType.InvokeMember(PropertyName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.GetProperty, Nothing, myInstance, Nothing)
-                If Not res Is Nothing Then
-                    Return res
-                Else
-                    Return Nothing
-                End If
+                Return myType.InvokeMember(PropertyName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.GetProperty, Nothing, myInstance, Nothing)
 
 
             Catch ex As Exception
@@ -558,14 +544,10 @@ Public Class Complier
             RaiseEvent OnError(Me.Errors)
         Else
             Try
-                Dim myType As Type
-                Dim myArgs() As Object
-                myType = myAssembly.GetType("Forms")
+                Dim myType As Type = myAssembly.GetType("Forms")
                 ' InvokeMember with SetProperty takes the new value as a one-element argument
                 ' array.
-                ReDim myArgs(0)
-                myArgs(0) = PropertyArgs
-                myType.InvokeMember(PropertyName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.SetProperty, Nothing, myInstance, myArgs)
+                myType.InvokeMember(PropertyName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.SetProperty, Nothing, myInstance, New Object() {PropertyArgs})
 
             Catch ex As Exception
                 If Not ex.Message = "Exception has been thrown by the target of an invocation." Then Errors.Add(ex.Message)

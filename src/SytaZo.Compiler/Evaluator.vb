@@ -12,20 +12,18 @@ Public Class Evaluator
       " return eval(expr); " + vbCr + vbLf + " }" + vbCr + vbLf + " }" + vbCr + vbLf + " }"
 
     Shared Sub New()
-        Dim a As [Assembly]
         Dim ic As ICodeCompiler = (New JScriptCodeProvider()).CreateCompiler()
         Dim cp As New CompilerParameters()
         cp.GenerateInMemory = True
         Dim cr As CompilerResults = ic.CompileAssemblyFromSource(cp, _jscriptSource)
-        a = cr.CompiledAssembly
-        _evaluatorType = a.GetType("Evaluator.Evaluator")
+        _evaluatorType = cr.CompiledAssembly.GetType("Evaluator.Evaluator")
         _evaluator = Activator.CreateInstance(_evaluatorType)
     End Sub
 
     Public Shared Function EvalToInteger(ByVal statement As String) As Integer
         Dim returnValue As String = EvalToString(statement)
 
-        Return Integer.Parse(returnValue.ToString())
+        Return Integer.Parse(returnValue)
     End Function
 
     Public Shared Function EvalToBoolean(ByVal statement As String) As Boolean
