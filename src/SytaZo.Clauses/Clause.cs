@@ -28,7 +28,7 @@ namespace SytaZo.Clauses.UserControls
               this.Clear();
               // Clear first because ReadXml adds the read rows to any rows already in the dataset.
               System.IO.StringReader reader = new System.IO.StringReader(value);
-              this.dsClause.ReadXml((System.IO.TextReader)reader);
+              this.dsClause.ReadXml(reader);
               this.setDirty(false);
           }
           
