@@ -3,10 +3,10 @@ using System.IO;
 using System.Net;
 using System.Data;
 using System.Windows.Forms;
-using dec = SytaZo.Encryption.Decrypt;
-using enc = SytaZo.Encryption.Encrypt;
-using ctk = SytaZo.Encryption.Keys;
-using zsp = SytaZo.SystemFramework.Properties;
+using Decrypt = SytaZo.Encryption.Decrypt;
+using Encrypt = SytaZo.Encryption.Encrypt;
+using Keys = SytaZo.Encryption.Keys;
+using Properties = SytaZo.SystemFramework.Properties;
 
 namespace SytaZo.DocumentServices
 {
@@ -21,11 +21,9 @@ namespace SytaZo.DocumentServices
 		{
 			get
 			{
-				string returnVal = "";
 				// The cache folder sits beside the executable, so the process needs write access
 				// to that folder.
-				returnVal = System.IO.Path.GetDirectoryName(Application.ExecutablePath) + "\\Cache";
-				return returnVal;
+				return System.IO.Path.GetDirectoryName(Application.ExecutablePath) + "\\Cache";
 			}
 		}
 
@@ -51,8 +49,8 @@ namespace SytaZo.DocumentServices
 			lib.Proxy.Credentials = CredentialCache.DefaultCredentials;
 			//Pass through the users current credentials.
 			lib.Credentials = CredentialCache.DefaultCredentials;
-			lib.Url = zsp.General.Default.Server + "/Library.asmx";
-			string encryptedid = enc.Encrypt64(id, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
+			lib.Url = Properties.General.Default.Server + "/Library.asmx";
+			string encryptedid = Encrypt.Encrypt64(id, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 			byte[] dataString = lib.FileGet(encryptedid, CurrVersion, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
 			// The server sends compressed bytes; decompress before decoding, since the cache
 			// stores the plain XML text and ReadXml needs it uncompressed.
@@ -62,9 +60,8 @@ namespace SytaZo.DocumentServices
 			string sData = encoding.GetString(dataString);
 			CacheSaveForm(sData, id);
 			TextReader tr = new StringReader(sData);
-			DataSet ds2 = new DataSet();
-			ds2.ReadXml(tr, XmlReadMode.Auto);
-			ds = ds2;
+			ds = new DataSet();
+			ds.ReadXml(tr, XmlReadMode.Auto);
 			return ds;
 		}
 
@@ -84,7 +81,7 @@ namespace SytaZo.DocumentServices
 				//Pass through the users current credentials.
 				lib.Credentials = CredentialCache.DefaultCredentials;
 				lib.Url = SytaZo.SystemFramework.Properties.General.Default.Server + "/Library.asmx";
-				string encryptedid = enc.Encrypt64(id, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
+				string encryptedid = Encrypt.Encrypt64(id, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 				newdata = lib.FileDocumentGet(encryptedid, currver, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
 
 				// A null reply from the server is returned as is and nothing is written to the
@@ -111,7 +108,7 @@ namespace SytaZo.DocumentServices
 				//Pass through the users current credentials.
 				lib.Credentials = CredentialCache.DefaultCredentials;
 				lib.Url = SytaZo.SystemFramework.Properties.General.Default.Server + "/User.asmx";
-				string encryptedid = enc.Encrypt64(id, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
+				string encryptedid = Encrypt.Encrypt64(id, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 				newdata = lib.FileGet(encryptedid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
 
 				if (newdata != null)
@@ -144,7 +141,7 @@ namespace SytaZo.DocumentServices
 					string inp = s.ReadToEnd();
 					s.Close();
 
-					inp = dec.DecryptBase64(inp, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
+					inp = Decrypt.DecryptBase64(inp, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 					TextReader tr = new StringReader(inp);
 					ds.ReadXml(tr, XmlReadMode.Auto);
 				}
@@ -191,7 +188,7 @@ namespace SytaZo.DocumentServices
 			//Use FileInfo object to get file size.
 			if (!(File.Exists(sPath)))
 				return data;
-			FileInfo fInfo = (new FileInfo(sPath));
+			FileInfo fInfo = new FileInfo(sPath);
 			long numBytes = fInfo.Length;
 
 			//Open FileStream to read file
@@ -237,7 +234,6 @@ namespace SytaZo.DocumentServices
 
 		private static int FormGetCurrVersionNumber(string id)
 		{
-			int ver = 0;
 			Qualetra.Library.Library lib = new Qualetra.Library.Library();
 
 			//Gets webproxy for the users browser
@@ -245,12 +241,10 @@ namespace SytaZo.DocumentServices
 			lib.Proxy.Credentials = CredentialCache.DefaultCredentials;
 			//Pass through the users current credentials.
 			lib.Credentials = CredentialCache.DefaultCredentials;
-			lib.Url = zsp.General.Default.Server + "/Library.asmx";
-			id = enc.Encrypt64(id, ctk.KeySytaZoWebServices).ToString();
+			lib.Url = Properties.General.Default.Server + "/Library.asmx";
+			id = Encrypt.Encrypt64(id, Keys.KeySytaZoWebServices).ToString();
 
-			ver = lib.FileGetCurrVersionNumber(id, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
-
-			return ver;
+			return lib.FileGetCurrVersionNumber(id, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
 		}
 
 		private static void CacheSaveForm(string data, string id)
@@ -263,7 +257,7 @@ namespace SytaZo.DocumentServices
 			TextWriter tw = new StreamWriter(CacheDirectory + "\\" + id + ".xml");
 			// Cached forms are kept as Base64 text encrypted with the same key that CacheGetForm
 			// decrypts with; both sides must change together.
-			data = enc.Encrypt64(data, ctk.KeySytaZoWebServices).ToString();
+			data = Encrypt.Encrypt64(data, Keys.KeySytaZoWebServices).ToString();
 			tw.WriteLine(data);
 			tw.Close();
 		}
@@ -275,8 +269,7 @@ namespace SytaZo.DocumentServices
 				Directory.CreateDirectory(CacheDirectory);
 			}
 
-			FileStream fs = null;
-			fs = new FileStream(CacheDirectory + "\\" + id + ".dat", FileMode.Create);
+			FileStream fs = new FileStream(CacheDirectory + "\\" + id + ".dat", FileMode.Create);
 			// Documents are stored as encrypted raw bytes, not Base64, matching the Decrypt call
 			// in CacheGetDocument.
 			data = SytaZo.Encryption.Encrypt.Encrypt(data, SytaZo.Encryption.Keys.KeySytaZoWebServices);

@@ -106,8 +106,7 @@ namespace SytaZo.DocumentServices.Forms
             if (userDocument != null)
             {
 
-                FileStream fsDoc = null;
-                fsDoc = new FileStream(tempFileNameDoc, System.IO.FileMode.Create);
+                FileStream fsDoc = new FileStream(tempFileNameDoc, System.IO.FileMode.Create);
                 fsDoc.Write(userDocument, 0, userDocument.Length);
                 fsDoc.Close();
                 

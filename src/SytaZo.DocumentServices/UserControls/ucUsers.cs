@@ -25,9 +25,9 @@ namespace SytaZo.DocumentServices.UserControls
             this.InitializeComponent();
             // Email stays bound but hidden so the Email property can still read it.
             this.cboUsers.DropDownList.Columns["Email"].Visible = false;
-            // The Name column is the combo width less 0x16 (22). At the designer width of 0xaf
-            // (175) that gives 153.
-            this.cboUsers.DropDownList.Columns["Name"].Width = this.cboUsers.Width - 0x16;
+            // The Name column is the combo width less 22. At the designer width of 175 that gives
+            // 153.
+            this.cboUsers.DropDownList.Columns["Name"].Width = this.cboUsers.Width - 22;
         }
 
         /// <summary>
@@ -69,14 +69,14 @@ namespace SytaZo.DocumentServices.UserControls
             this.cboUsers.Name = "cboUsers";
             this.cboUsers.SelectedIndex = -1;
             this.cboUsers.SelectedItem = null;
-            this.cboUsers.Size = new Size(0xaf, 20);
+            this.cboUsers.Size = new Size(175, 20);
             this.cboUsers.TabIndex = 0;
             this.cboUsers.ValueChanged += new EventHandler(this.cboUsers_ValueChanged);
             base.AutoScaleDimensions = new SizeF(6f, 13f);
             base.AutoScaleMode = AutoScaleMode.Font;
             base.Controls.Add(this.cboUsers);
             base.Name = "ucUsers";
-            base.Size = new Size(0xaf, 20);
+            base.Size = new Size(175, 20);
             ((ISupportInitialize)this.cboUsers).EndInit();
             base.ResumeLayout(false);
             base.PerformLayout();
@@ -96,7 +96,7 @@ namespace SytaZo.DocumentServices.UserControls
                 library.Credentials = CredentialCache.DefaultCredentials;
                 library.Url = General.Default.Server + "/Library.asmx";
                 FileID = Encryption.Encrypt.Encrypt64(FileID, Encryption.Keys.KeySytaZoWebServices).ToString();
-                DataSet set = library.FilesReviewerGet(FileID, License.EncryptedUser);
+                DataSet set = library.FileReviewersGet(FileID, License.EncryptedUser);
                 this.cboUsers.DropDownList.ValueMember = "UserID";
                 this.cboUsers.DropDownList.DisplayMember = "Name";
                 this.cboUsers.DropDownList.DataMember = "FileReviewers";
@@ -163,7 +163,7 @@ namespace SytaZo.DocumentServices.UserControls
                 string str = "";
                 if (this.cboUsers.Text != null)
                 {
-                    str = this.cboUsers.Text.ToString();
+                    str = this.cboUsers.Text;
                 }
                 return str;
             }

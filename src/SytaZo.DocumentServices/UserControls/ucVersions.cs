@@ -18,7 +18,7 @@ namespace SytaZo.DocumentServices.UserControls
         private IContainer components = null;
         private Janus.Windows.GridEX.GridEX grdMain = null;
         private string _ID;
-        private FileTypes _FileID = FileTypes.Form;
+        private FileTypes _FileType = FileTypes.Form;
 
         public ucVersions()
         {
@@ -76,14 +76,14 @@ namespace SytaZo.DocumentServices.UserControls
             this.grdMain.GridLines = Janus.Windows.GridEX.GridLines.Vertical;
             this.grdMain.Location = new Point(0, 0);
             this.grdMain.Name = "grdMain";
-            this.grdMain.Size = new Size(0x2d5, 0x1b2);
+            this.grdMain.Size = new Size(725, 434);
             this.grdMain.TabIndex = 0;
             this.grdMain.VisualStyle = Janus.Windows.GridEX.VisualStyle.Office2007;
             base.AutoScaleDimensions = new SizeF(6f, 13f);
             base.AutoScaleMode = AutoScaleMode.Font;
             base.Controls.Add(this.grdMain);
             base.Name = "ucVersions";
-            base.Size = new Size(0x2d5, 0x1b2);
+            base.Size = new Size(725, 434);
             ((ISupportInitialize)this.grdMain).EndInit();
             base.ResumeLayout(false);
         }
@@ -115,11 +115,11 @@ namespace SytaZo.DocumentServices.UserControls
         {
             get
             {
-                return this._FileID;
+                return this._FileType;
             }
             set
             {
-                this._FileID = value;
+                this._FileType = value;
             }
         }
 

@@ -84,12 +84,5 @@ namespace Qualetra.Library {
             this.Invoke("FileReviewersUpdate", new object[] {
                         data, fileId, user});
         }
-        
-        /// <summary>
-        /// The reviewers of a file under the name SytaZo.DocumentServices' ucUsers calls: the FileReviewersGet call.
-        /// </summary>
-        public System.Data.DataSet FilesReviewerGet(string fileId, string user) {
-            return this.FileReviewersGet(fileId, user);
-        }
     }
 }
