@@ -28,8 +28,6 @@ namespace SytaZo.File.Answer.UserControls
                 {
                     if (System.IO.File.Exists(value))
                     {
-                        var fi = new FileInfo(value);
-
                         Info = new DataSet();
                         Info.ReadXml(value, XmlReadMode.Auto);
 
@@ -334,7 +332,6 @@ namespace SytaZo.File.Answer.UserControls
                 }
                 catch { }
                 Application.DoEvents();
-                int cols = grdAnswerFile.Tables[0].Columns.Count;
                 grdAnswerFile.Tables[0].PreviewRow = true;
                 foreach (Janus.Windows.GridEX.GridEXTable table in grdAnswerFile.Tables)
                 {
@@ -408,13 +405,13 @@ namespace SytaZo.File.Answer.UserControls
         }
         TreeNode addChildNode(TreeNode tnParent, string tblName)
         {
-            var tnParent1 = new TreeNode();
-            tnParent1.Text = tblName;
-            tnParent1.Tag = tblName;
-            tnParent1.SelectedImageKey = "Repeat";
-            tnParent1.ImageKey = "Repeat";
-            tnParent.Nodes.Add(tnParent1);
-            return tnParent1;
+            var tnChild = new TreeNode();
+            tnChild.Text = tblName;
+            tnChild.Tag = tblName;
+            tnChild.SelectedImageKey = "Repeat";
+            tnChild.ImageKey = "Repeat";
+            tnParent.Nodes.Add(tnChild);
+            return tnChild;
         }
         private void tvAnswerFile_NodeMouseClick(object sender, TreeNodeMouseClickEventArgs e)
         {
@@ -432,10 +429,8 @@ namespace SytaZo.File.Answer.UserControls
                 if (data.Contains("base64"))
                 {
                     var sReader = new StringReader(data);
-                    var stream = new MemoryStream();
-                    var serializer = new XmlSerializer(stream.GetBuffer().GetType());
+                    var serializer = new XmlSerializer(typeof(byte[]));
                     var img = new Bitmap(new MemoryStream((byte[]) serializer.Deserialize(sReader)));
-                    int rowheight = grdAnswerFile.Tables[0].RowHeight;
                     cell.Text = "";
                     Image PictureData = img.GetThumbnailImage(24, 24, ThumbnailCallback, new IntPtr());
                     img.Dispose();
@@ -454,7 +449,6 @@ namespace SytaZo.File.Answer.UserControls
             {
                 foreach (Janus.Windows.GridEX.GridEXCell cell in e.Row.Cells)
                 {
-                    string key = cell.Column.Key;
                     string data = cell.Value.ToString();
                     if (data.Contains("base64"))
                     {
@@ -473,7 +467,7 @@ namespace SytaZo.File.Answer.UserControls
         {
         }
 
-        private void btnSave(object sender, EventArgs e)
+        private void btnSave_Click(object sender, EventArgs e)
         {
             if (isUserInfo)
             {
@@ -509,10 +503,10 @@ namespace SytaZo.File.Answer.UserControls
 
         public bool isUserInfo
         {
-            get { return m_isUSerInfo; }
+            get { return m_isUserInfo; }
             set
             {
-                m_isUSerInfo = value;
+                m_isUserInfo = value;
                 if (value)
                 {
                     this.mnuSaveInfoFile.Text = "Save User Info";
@@ -532,7 +526,7 @@ namespace SytaZo.File.Answer.UserControls
             get { return this.pnlTop.Text; }
             set { this.pnlTop.Text = value; }
         }
-        bool m_isUSerInfo = false;
+        bool m_isUserInfo = false;
         private string m_Title;
         public void LoadUserData()
         {
@@ -1011,7 +1005,7 @@ namespace SytaZo.File.Answer.UserControls
             this.mnuSaveInfoFile.Size = new System.Drawing.Size(122, 22);
             this.mnuSaveInfoFile.Text = "Export as XML File";
             this.mnuSaveInfoFile.ToolTipText = "Export to XML File";
-            this.mnuSaveInfoFile.Click += new System.EventHandler(this.btnSave);
+            this.mnuSaveInfoFile.Click += new System.EventHandler(this.btnSave_Click);
             // 
             // toolStripSeparator1
             // 
