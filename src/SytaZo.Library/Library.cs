@@ -23,8 +23,6 @@ namespace SytaZo.Library
 
         public string FileGet(string formid, bool curver)
         {
-            string ret = "";
-
             // The base FileGet receives the encrypted form of formid, not the raw identifier.
             formid = SytaZo.Encryption.Encrypt.Encrypt64(formid, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 
@@ -34,80 +32,54 @@ namespace SytaZo.Library
 
             // The content is decoded as UTF-8, which keeps accented and other non-ASCII text.
             System.Text.UTF8Encoding encoding = new System.Text.UTF8Encoding();
-            ret = encoding.GetString(tmp);
-
-            return ret;
+            return encoding.GetString(tmp);
         }
 
         public byte[] FileDocumentGet(string formid)
         {
-            byte[] ret = null;
-
             formid = SytaZo.Encryption.Encrypt.Encrypt64(formid, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 
             // Unlike FileGet, the bytes are returned as sent by the service, with no
             // decompression, and the version flag is always false.
-            ret = this.FileDocumentGet(formid, false, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
-           
-            return ret;
+            return this.FileDocumentGet(formid, false, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
         }
 
         public int FileGetCurrVersionNumber(string formid)
         {
-            int ret = 0;
-
             formid = SytaZo.Encryption.Encrypt.Encrypt64(formid, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 
-            ret = this.FileGetCurrVersionNumber(formid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
-
-            return ret;
+            return this.FileGetCurrVersionNumber(formid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
         }
 
         public string FileGetFolderID(string formid)
         {
-            string ret = "";
-
             formid = SytaZo.Encryption.Encrypt.Encrypt64(formid, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 
-            ret = this.FileGetFolderID(formid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
-
-            return ret;
+            return this.FileGetFolderID(formid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
         }
 
         public System.Data.DataSet UsersGet()
         {
-            System.Data.DataSet ret = null;
-
             string libid = SytaZo.SystemFramework.Helper.License.License.LibraryID;
             libid = SytaZo.Encryption.Encrypt.Encrypt64(libid, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 
-            ret = this.UsersGet(libid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
-
-            return ret;
+            return this.UsersGet(libid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
         }
 
         public System.Data.DataSet FolderUserPermissionsGet(string folderid, string userid)
         {
-            System.Data.DataSet ret = null;
-
             folderid = SytaZo.Encryption.Encrypt.Encrypt64(folderid, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 
             // Only folderid is encrypted; userid is passed as given, while
             // FolderUserPermissionsUpdate does encrypt its userid.
-            ret = this.FolderUserPermissionsGet(folderid, userid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
-
-            return ret;
+            return this.FolderUserPermissionsGet(folderid, userid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
         }
 
         public System.Data.DataSet FileReviewersGet(string fileid)
         {
-            System.Data.DataSet ret = null;
-
             fileid = SytaZo.Encryption.Encrypt.Encrypt64(fileid, SytaZo.Encryption.Keys.KeySytaZoWebServices).ToString();
 
-            ret = this.FileReviewersGet(fileid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
-
-            return ret;
+            return this.FileReviewersGet(fileid, SytaZo.SystemFramework.Helper.License.License.EncryptedUser);
         }
 
         public void FileReviewersUpdate(string data, string fileid)

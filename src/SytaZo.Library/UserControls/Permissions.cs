@@ -37,8 +37,7 @@ namespace SytaZo.Library.UserControls
 			Library oLibrary = new Library();
 			// Call LoadPermissions first, because _Data stays null until then. GetXml serializes
 			// the whole DataSet, so every row is sent, including unchanged ones.
-			string strdata = _Data.GetXml();
-			oLibrary.FolderUserPermissionsUpdate(strdata, userid);
+			oLibrary.FolderUserPermissionsUpdate(_Data.GetXml(), userid);
 		}
 
 	}

@@ -24,12 +24,9 @@ namespace SytaZo.Library.UserControls
 			//
 			//gridMain_DesignTimeLayout_Reference_0
 			//
-			gridMain_DesignTimeLayout_Reference_0.Instance = ((object)(resources.GetObject("gridMain_DesignTimeLayout_Reference_0.Instance")));
-			Janus.Windows.Common.Layouts.JanusLayoutReferenceCollection layoutReferences = gridMain_DesignTimeLayout.LayoutReferences;
-			Janus.Windows.Common.Layouts.JanusLayoutReference[] layoutReferenceArray = new Janus.Windows.Common.Layouts.JanusLayoutReference[1];
-			layoutReferenceArray[0] = gridMain_DesignTimeLayout_Reference_0;
-			layoutReferences.AddRange(layoutReferenceArray);
-			gridMain_DesignTimeLayout.LayoutString = (string)(resources.GetString("gridMain_DesignTimeLayout.LayoutString"));
+			gridMain_DesignTimeLayout_Reference_0.Instance = resources.GetObject("gridMain_DesignTimeLayout_Reference_0.Instance");
+			gridMain_DesignTimeLayout.LayoutReferences.AddRange(new Janus.Windows.Common.Layouts.JanusLayoutReference[] { gridMain_DesignTimeLayout_Reference_0 });
+			gridMain_DesignTimeLayout.LayoutString = resources.GetString("gridMain_DesignTimeLayout.LayoutString");
 			this.gridMain.DesignTimeLayout = gridMain_DesignTimeLayout;
 			this.gridMain.Dock = System.Windows.Forms.DockStyle.Fill;
 			this.gridMain.GroupByBoxVisible = false;

@@ -1,6 +1,5 @@
 // Stand-in for the layout references of Janus.Windows.Common.v3.dll, which no registry serves. A
 // reference keeps the path and the object that the designer code hands it; nothing reads them.
-using System.Collections.Generic;
 
 namespace Janus.Windows.Common.Layouts
 {
@@ -14,9 +13,5 @@ namespace Janus.Windows.Common.Layouts
         public string Path { get; private set; }
 
         public object Instance { get; set; }
-    }
-
-    public class JanusLayoutReferenceCollection : List<JanusLayoutReference>
-    {
     }
 }

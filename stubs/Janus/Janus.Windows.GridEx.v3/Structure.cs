@@ -10,6 +10,7 @@
 // cells (ColumnButtonClick), Link="True" a link (LinkClicked). Anything else in the string is ignored,
 // and a string that names no column leaves the columns to the bound table.
 using System;
+using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Drawing;
 using System.Windows.Forms;
@@ -22,7 +23,7 @@ namespace Janus.Windows.GridEX
     {
         public string LayoutString { get; set; }
 
-        public JanusLayoutReferenceCollection LayoutReferences { get; } = new JanusLayoutReferenceCollection();
+        public List<JanusLayoutReference> LayoutReferences { get; } = new List<JanusLayoutReference>();
 
         internal GridEXTable ReadRootTable()
         {
