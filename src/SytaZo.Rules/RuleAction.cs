@@ -97,20 +97,13 @@ namespace SytaZo.Rules
         public string Field { get { return m_Field; } set { m_Field = value; } }
         private string BuildMessageBox()
         {
-            string strRule = "";
-
-            strRule = Environment.NewLine +
+            return Environment.NewLine +
                     "MessageBox.Show(" + Quote + Value + Quote + ")" + Environment.NewLine;
-            return strRule;
 
         }
         private string BuildMessageBoxDescription()
         {
-            string strResult = "";
-
-            strResult = "Show a Message Box: " + Value;
-
-            return strResult;
+            return "Show a Message Box: " + Value;
 
         }
 
