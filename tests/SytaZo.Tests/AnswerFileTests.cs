@@ -9,7 +9,7 @@ using Xunit;
 
 namespace SytaZo.Tests
 {
-    // AnswerFile.ID, Load(), Save(...), Copy(...) and Delete() (J26) go through OleDb and Jet, which
+    // AnswerFile.ID, Load(), Save(...), Copy(...) and Delete() go through OleDb and Jet, which
     // this machine lacks; no test here sets ID or saves a control that has no file.
     public class AnswerFileTests
     {
